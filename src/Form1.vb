@@ -16,7 +16,7 @@ Public Class Form1
         End If
 
         If Not Directory.Exists("C:\Skywarn") Then
-            Directory.CreateDirectory("C:\Skywarn\")
+            Directory.CreateDirectory("C:\Skywarn")
         End If
 
         Dim objFtp As New FTP()
@@ -49,17 +49,17 @@ Public Class Form1
 
         Dim desktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
 
-        desktopPath &= "\SkywarnTeam.lnk"
+        desktopPath = IO.Path.Combine(desktopPath, "SkywarnTeam.lnk")
 
         Try
-            IO.File.Copy("C:\Skywarn\SkywarnTeam.lnk", desktopPath, True)
+            IO.File.Copy(IO.Path.Combine(path, "SkywarnTeam.lnk"), desktopPath, True)
             MsgBox("Installation completed and the application will begin when you click OK. The application has been installed in your C:\Skywarn folder.")
         Catch ex As Exception
             MsgBox("There was a problem installing the desktop icon.  Go to your c:\Skywarn folder and right click on the SkywarnArkansasTeam Application then select Send to Desktop.")
         End Try
 
 
-        Directory.SetCurrentDirectory("c:\Skywarn")
+        Directory.SetCurrentDirectory(path)
         Shell("SkywarnArkansasTeam.exe", AppWinStyle.NormalFocus)
         Me.Close()
     End Sub
