@@ -41,6 +41,9 @@ Public Class Form1
             Label2.Update()
             objFtp.GetFile(path, "SkywarnTeam.lnk")
 
+        Else
+            MsgBox("Unable to connect to the server to download the Team Portal.  Check your internet connection and run the install again.")
+            End
         End If
 
         objFtp.CloseConnection()

@@ -17,11 +17,13 @@ Public Class InstallerTests
         Assert.Equal(0, objProcess.ExitCode)
     End Sub
 
-    Private Function RunInstaller(ByVal strAnswer As String, ByVal blnDesktop As Boolean) As String
+    Private Function RunInstaller(ByVal strAnswer As String, ByVal blnDesktop As Boolean, Optional ByVal blnOffline As Boolean = False) As String
         Directory.CreateDirectory(strDrive)
         Directory.CreateDirectory(strHome)
         If blnDesktop Then Directory.CreateDirectory(Path.Combine(strHome, "Desktop"))
-        Dim objInfo As New ProcessStartInfo("mono", """" & Path.Combine(strBin, "SkywarnArkansasTeamInstall.exe") & """")
+        Dim strInstaller As String = "mono """ & Path.Combine(strBin, "SkywarnArkansasTeamInstall.exe") & """"
+        ' Offline: a network of its own with only the loopback that Mono's X11 driver needs, so no FTP server answers.
+        Dim objInfo As New ProcessStartInfo("unshare", If(blnOffline, "-n sh -c 'ip link set lo up && exec " & strInstaller & "'", strInstaller))
         objInfo.UseShellExecute = False
         objInfo.RedirectStandardOutput = True
         objInfo.WorkingDirectory = strDrive
@@ -65,6 +67,15 @@ Public Class InstallerTests
         Dim strOutput As String = RunInstaller("Yes", False)
         Assert.Empty(Directory.GetFiles(strHome, "*.lnk", SearchOption.AllDirectories))
         Assert.Contains("started in " & strInstall, strOutput)
+    End Sub
+
+    <Fact>
+    Public Sub YesWhileOfflineStartsNoStaleTeamPortal()
+        Directory.CreateDirectory(strInstall)
+        For Each strFile As String In Directory.GetFiles(strServed)
+            File.Copy(strFile, Path.Combine(strInstall, Path.GetFileName(strFile)))
+        Next
+        Assert.DoesNotContain("started in", RunInstaller("Yes", True, True))
     End Sub
 
     <Fact>
