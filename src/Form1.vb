@@ -30,16 +30,21 @@ Public Class Form1
             objFtp.SetWorkingDir("/site2/Skywarn/Install")
             Label2.Text = "Downloading Team Portal App"
             Label2.Update()
-            objFtp.GetFile(path, "SkywarnArkansasTeam.exe")
-            objFtp.GetFile(path, "SkywarnArkansasTeam.pdb")
-            objFtp.GetFile(path, "SkywarnArkansasTeam.vshost.exe")
+            Try
+                objFtp.GetFile(path, "SkywarnArkansasTeam.exe")
+                objFtp.GetFile(path, "SkywarnArkansasTeam.pdb")
+                objFtp.GetFile(path, "SkywarnArkansasTeam.vshost.exe")
 
-            objFtp.GetFile(path, "SkywarnArkansasTeam.xml")
+                objFtp.GetFile(path, "SkywarnArkansasTeam.xml")
 
-            objFtp.GetFile(path, "ping.wav")
-            Label2.Text = "Downloading Desktop"
-            Label2.Update()
-            objFtp.GetFile(path, "SkywarnTeam.lnk")
+                objFtp.GetFile(path, "ping.wav")
+                Label2.Text = "Downloading Desktop"
+                Label2.Update()
+                objFtp.GetFile(path, "SkywarnTeam.lnk")
+            Catch ex As Exception
+                MsgBox("Unable to download the Team Portal from the server.  Check your internet connection and run the install again.")
+                End
+            End Try
 
         Else
             MsgBox("Unable to connect to the server to download the Team Portal.  Check your internet connection and run the install again.")

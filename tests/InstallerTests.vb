@@ -69,13 +69,22 @@ Public Class InstallerTests
         Assert.Contains("started in " & strInstall, strOutput)
     End Sub
 
-    <Fact>
-    Public Sub YesWhileOfflineStartsNoStaleTeamPortal()
+    ' Offline, the login fails; online, the server has lost ping.wav and refuses it partway through the downloads.
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub YesWhenServerFailsStartsNoStaleTeamPortal(ByVal blnOffline As Boolean)
         Directory.CreateDirectory(strInstall)
         For Each strFile As String In Directory.GetFiles(strServed)
             File.Copy(strFile, Path.Combine(strInstall, Path.GetFileName(strFile)))
         Next
-        Assert.DoesNotContain("started in", RunInstaller("Yes", True, True))
+        Dim strLost As String = Path.Combine(strServed, "ping.wav")
+        If Not blnOffline Then File.Move(strLost, strDrive & ".wav")
+        Try
+            Assert.DoesNotContain("started in", RunInstaller("Yes", True, blnOffline))
+        Finally
+            If Not blnOffline Then File.Move(strDrive & ".wav", strLost)
+        End Try
     End Sub
 
     <Fact>
