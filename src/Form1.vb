@@ -11,7 +11,7 @@ Public Class Form1
         Me.Refresh()
 
         strMsg = "This application requires a high resolution monitor that will be able to display an area of 13 1/8"" width and 7"" height. In addition, Chrome must be installed.  Do you still want to install the Team Portal?"
-        If MsgBox(strMsg, MsgBoxStyle.YesNo, "Skywarn Arkansas Team Install") <> 6 Then
+        If MsgBox(strMsg, MsgBoxStyle.YesNo, "Skywarn Arkansas Team Install") <> MsgBoxResult.Yes Then
             End
         End If
 
